@@ -161,9 +161,9 @@ Public Class Ent_PicPanel
             For iCnt = 0 To psFilePath_Bach.Length - 1
                 img = Image.FromFile(psFilePath_Bach(iCnt))
                 sFN = ""
-                ' Only the part after the last backslash is stored, so SelectedFielPath returns a
-                ' bare file name, or an empty one when there is no backslash.
-                iIdx = psFilePath_Bach(iCnt).LastIndexOf("\", psFilePath_Bach(iCnt).Length - 1)
+                ' Only the part after the last directory separator is stored, so SelectedFielPath
+                ' returns a bare file name, or an empty one when there is no separator.
+                iIdx = psFilePath_Bach(iCnt).LastIndexOf(Path.DirectorySeparatorChar, psFilePath_Bach(iCnt).Length - 1)
                 If iIdx <> -1 Then
                     sFN = psFilePath_Bach(iCnt).Substring(iIdx + 1)
                 End If

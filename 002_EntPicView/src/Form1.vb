@@ -276,8 +276,7 @@ Partial Public Class Form1
         dlg.ShowDialog()
         If gbReLoadFlg = True Then
             gbReLoadFlg = False
-            ' An aborted search does not clear piExec here, so Enter in the keyword box stays
-            ' blocked until the next search sets it again.
+            ' The aborted worker clears piExec itself as it ends, so Enter starts a search again.
             If piExec = True Then
                 Try
                     worker.Abort()
@@ -895,6 +894,70 @@ Partial Public Class Form1
 
 
         Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The search worker: fetches the hits of the page that piFindMode asks for, then each
+    ''' thumbnail, and shows them with the count, the page and the Back/Next buttons.
+    ''' </summary>
+    Private Sub adding()
+        Dim i As Integer
+        Dim iCnt As Integer = 0
+        Dim oImg As System.Drawing.Image
+        Dim dlgExecStatus As New ExecStatusDelegate(AddressOf ExecStatus)
+
+        Try
+            pclImageBox = pclSrc_Google.GetImages(psKeyWord, piFindMode)
+            Me.Invoke(dlgExecStatus, New Object() {0})
+            For i = 0 To pclImageBox.ImgCount - 1
+                oImg = downloadImage(pclImageBox(i))
+                If Not oImg Is Nothing Then
+                    Me.Invoke(New AddImageDelegate(AddressOf AddPictImage), New Object() {oImg, pclImageBox.LIURL(i)})
+                    iCnt += 1
+                End If
+                Me.Invoke(dlgExecStatus, New Object() {0})
+            Next
+            Me.Invoke(dlgExecStatus, New Object() {0})
+            Me.Invoke(New DspCountDelegate(AddressOf DspCount), New Object() {iCnt})
+            Me.Invoke(New DspPageDelegate(AddressOf DspPage), New Object() {pclSrc_Google.MaxPage})
+            Me.Invoke(New BackBtnEnabledDelegate(AddressOf BackBtnEnabled), New Object() {pclSrc_Google.MaxPage > 1})
+            Me.Invoke(New NextBtnEnabledDelegate(AddressOf NextBtnEnabled), New Object() {pclSrc_Google.NextData})
+        Catch ex As System.Threading.ThreadAbortException
+        Catch ex As Exception
+        Finally
+            Try
+                Me.BeginInvoke(New EndExecDelegate(AddressOf EndExec), New Object() {Thread.CurrentThread})
+            Catch ex As Exception
+            End Try
+        End Try
+    End Sub
+
+    Private Delegate Sub EndExecDelegate(ByVal oWorker As Thread)
+    ''' <summary>
+    ''' Back, Next and a new search start their worker before the aborted one's end reaches the
+    ''' UI thread, so only the current worker clears piExec and enables the Search button.
+    ''' </summary>
+    Private Sub EndExec(ByVal oWorker As Thread)
+        If worker Is oWorker Then
+            piExec = False
+            FindBtnEnabled(True)
+        End If
+    End Sub
+
+    Private Sub Ent_PicPanel2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim psWork As String = ""
+
+        Try
+            psWork = Ent_PicPanel2.SelectedFielPath
+            If psWork <> "" Then
+                lblURL.Text = psWork
+                If e.Clicks = 2 AndAlso e.Button = MouseButtons.Left Then
+                    Process.Start(psWork)
+                End If
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Life シリーズ ")
         End Try
     End Sub
 
