@@ -71,13 +71,16 @@ static int same_name(const char *name, size_t n, const char *want)
     return n == strlen(want) && strncasecmp(name, want, n) == 0;
 }
 
-/* Walks the lines of buf; for each gives its start, its length without the line end, and where
-   the next line starts. */
-#define FOR_LINES(buf, len, pos, n, next) \
-    for (size_t pos = 0, n, next; pos < (len) && \
-         ((next = pos), 1) && ((void)({ while (next < (len) && (buf)[next] != '\n') next++; \
-             n = next - pos; if (n && (buf)[pos + n - 1] == '\r') n--; if (next < (len)) next++; }), 1); \
-         pos = next)
+/* The line that starts at pos: gives its length without the line end, returns where the next
+   line starts. */
+static size_t line_at(const char *buf, size_t len, size_t pos, size_t *n)
+{
+    size_t end = pos;
+    while (end < len && buf[end] != '\n') end++;
+    *n = end - pos;
+    if (*n && buf[end - 1] == '\r') (*n)--;
+    return end < len ? end + 1 : end;
+}
 
 static uint32_t utf8_to_utf16(const char *s, size_t n, uint16_t *out, uint32_t size)
 {
@@ -115,7 +118,8 @@ uint32_t GetPrivateProfileString(const char *section, const char *key, const cha
     free(path);
     if (size == 0) { free(buf); return 0; }
     if (buf) {
-        FOR_LINES(buf, len, pos, n, next) {
+        for (size_t pos = 0, n, next; pos < len; pos = next) {
+            next = line_at(buf, len, pos, &n);
             const char *name, *v;
             size_t name_n, v_n;
             if (section_line(buf + pos, n, &name, &name_n))
@@ -142,7 +146,8 @@ int WritePrivateProfileString(const char *section, const char *key, const char *
     int in_section = 0, done = 0;
     if (!value) value = "";
     if (buf) {
-        FOR_LINES(buf, len, pos, n, next) {
+        for (size_t pos = 0, n, next; pos < len; pos = next) {
+            next = line_at(buf, len, pos, &n);
             const char *name, *v;
             size_t name_n, v_n;
             if (!done && section_line(buf + pos, n, &name, &name_n)) {

@@ -74,22 +74,19 @@ Public Class PcTabTests
         ClickThumb(pForm.Ent_PicPanel1, 1, 1)
         Assert.Equal("b.JPG", pForm.lblDir.Text)
         ' Mono's Process.Start can't hand a document to a default program, and says so.
-        Dim sSaid As String = ""
-        OnNextDialog(AddressOf IsMessageBox, Sub(m)
-                                                 sSaid = Said(m)
-                                                 m.DialogResult = DialogResult.OK
-                                             End Sub)
+        Dim oSaid = AnswerMessageBox(DialogResult.OK)
         File.Move(Path.Combine(psDir, "b.JPG"), Path.Combine(psDir, "b.jpg"))
         ClickThumb(pForm.Ent_PicPanel1, 1, 2)
-        Assert.Equal("", sSaid)
+        Assert.Equal("", oSaid.Value)
         File.Move(Path.Combine(psDir, "b.jpg"), Path.Combine(psDir, "b.JPG"))
         ClickThumb(pForm.Ent_PicPanel1, 1, 2)
-        Assert.True(Pump(Function() sSaid <> ""))
-        Assert.Equal(New ComponentModel.Win32Exception(5).Message, sSaid)
+        Assert.True(Pump(Function() oSaid.Value <> ""))
+        Assert.Equal(New ComponentModel.Win32Exception(5).Message, oSaid.Value)
     End Sub
 
     <Fact>
     Public Sub TrackBars_ResizeTheThumbnails()
+        Assert.InRange(pForm.TrackBar1.Right, pForm.TrackBar1.Width, pForm.TabPage3.ClientSize.Width)
         pForm.TrackBar1.Value = 60
         CallProtected(pForm.TrackBar1, "OnScroll", EventArgs.Empty)
         pForm.TrackBar2.Value = 70
@@ -101,13 +98,9 @@ Public Class PcTabTests
     Public Sub DeletedFolder_AsksAndReloadsTheTree()
         Dim oNode As TreeNode = NodeOf(Path.Combine(psDir, "sub"))
         Directory.Delete(Path.Combine(psDir, "sub"))
-        Dim bAsked As Boolean = False
-        OnNextDialog(AddressOf IsMessageBox, Sub(m)
-                                                 bAsked = True
-                                                 m.DialogResult = DialogResult.Yes
-                                             End Sub)
+        Dim oSaid = AnswerMessageBox(DialogResult.Yes)
         DoubleClick(oNode)
-        Assert.True(bAsked)
+        Assert.StartsWith("ﾃﾞｨﾚｸﾄﾘ構成が変更されています。", oSaid.Value)
         Assert.Null(oNode.TreeView)
         Assert.Equal(1, Tree.Nodes(0).Nodes(0).Nodes.Count)
     End Sub
@@ -125,15 +118,11 @@ Public Class PcTabTests
         Assert.Equal("", pForm.lblDir.Text)
         Assert.Null(oOld.TreeView)
 
-        Dim bAsked As Boolean = False
-        OnNextDialog(AddressOf IsMessageBox, Sub(m)
-                                                 bAsked = True
-                                                 m.DialogResult = DialogResult.No
-                                             End Sub)
+        Dim oSaid = AnswerMessageBox(DialogResult.No)
         giLoadFlg = 1
         pForm.mnuStop.PerformClick()
         giLoadFlg = 0
-        Assert.True(bAsked)
+        Assert.Equal("読込みを中止しますか", oSaid.Value)
 
         pForm.mnuTopMost.PerformClick()
         Assert.True(pForm.TopMost AndAlso pForm.mnuTopMost.Checked)

@@ -114,23 +114,22 @@ Public Class SettingsTests
         WriteIni("PORT=3128")
         Using oForm As Form1 = OpenForm1()
             Dim sIni As String = File.ReadAllText(IniPath)
-            Dim bAsked, bStayed As Boolean
+            Dim oSaid As Runtime.CompilerServices.StrongBox(Of String) = Nothing
+            Dim bStayed As Boolean
             oForm.Button3.Enabled = True
             OnNextDialog(Function(f) TypeOf f Is frmProk,
                          Sub(f)
                              Dim dlg As frmProk = f
                              dlg.txtPort.Text = "10000"
                              dlg.chkProxy.Checked = True
-                             OnNextDialog(AddressOf IsMessageBox, Sub(m)
-                                                                      bAsked = True
-                                                                      m.DialogResult = DialogResult.OK
-                                                                  End Sub)
+                             oSaid = AnswerMessageBox(DialogResult.OK)
                              dlg.btnOK.PerformClick()
                              bStayed = dlg.Visible
                              dlg.btnCancel.PerformClick()
                          End Sub)
             oForm.mnuOption.PerformClick()
-            Assert.True(bAsked AndAlso bStayed)
+            Assert.Equal("ポートの入力が不正です", oSaid.Value)
+            Assert.True(bStayed)
             Assert.Equal("3128", gstOptionInf.sPort)
             Assert.False(gstOptionInf.bProxyFlg)
             Assert.True(oForm.Button3.Enabled)

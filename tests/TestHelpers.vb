@@ -46,8 +46,7 @@ Public Module TestHelpers
     End Sub
 
     ''' <summary>
-    ''' Answers the next modal window that fits, from a timer that runs inside its modal loop;
-    ''' the message boxes are "MessageBoxForm".
+    ''' Answers the next modal window that fits, from a timer that runs inside its modal loop.
     ''' </summary>
     Public Sub OnNextDialog(ByVal fits As Func(Of Form, Boolean), ByVal answer As Action(Of Form))
         Dim oTimer As New Timer With {.Interval = 50}
@@ -63,13 +62,17 @@ Public Module TestHelpers
         oTimer.Start()
     End Sub
 
-    Public Function IsMessageBox(ByVal oForm As Form) As Boolean
-        Return oForm.GetType().Name = "MessageBoxForm"
-    End Function
-
-    ''' <summary>The text that a message box shows.</summary>
-    Public Function Said(ByVal oBox As Form) As String
-        Return oBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(oBox)
+    ''' <summary>
+    ''' Gives the next message box the answer; the holder gets its text, "" until it shows.
+    ''' </summary>
+    Public Function AnswerMessageBox(ByVal eAnswer As DialogResult) As Runtime.CompilerServices.StrongBox(Of String)
+        Dim oSaid As New Runtime.CompilerServices.StrongBox(Of String)("")
+        OnNextDialog(Function(f) f.GetType().Name = "MessageBoxForm",
+                     Sub(m)
+                         oSaid.Value = m.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(m)
+                         m.DialogResult = eAnswer
+                     End Sub)
+        Return oSaid
     End Function
 
     Public Sub SaveImage(ByVal sPath As String, ByVal iSize As Integer, ByVal oColor As Color)

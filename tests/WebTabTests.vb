@@ -145,14 +145,10 @@ Public Class WebTabTests
         Search("cat_icon")
         Assert.Equal("http://127.0.0.1:" & pStandIn.Port & "/img/0/cat_icon.png", FirstUrl())
         ' Mono's Process.Start can't hand a URL to a default program, and says so.
-        Dim sSaid As String = ""
-        OnNextDialog(AddressOf IsMessageBox, Sub(m)
-                                                 sSaid = Said(m)
-                                                 m.DialogResult = DialogResult.OK
-                                             End Sub)
+        Dim oSaid = AnswerMessageBox(DialogResult.OK)
         ClickThumb(pForm.Ent_PicPanel2, 0, 2)
-        Assert.True(Pump(Function() sSaid <> ""))
-        Assert.Equal(New ComponentModel.Win32Exception(2).Message, sSaid)
+        Assert.True(Pump(Function() oSaid.Value <> ""))
+        Assert.Equal(New ComponentModel.Win32Exception(2).Message, oSaid.Value)
     End Sub
 
     <Fact>

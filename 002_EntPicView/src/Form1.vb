@@ -178,6 +178,9 @@ Partial Public Class Form1
         ' thumbnail.
         TrackBar1.Maximum = Ent_PicPanel1.ClientSize.Width
         TrackBar1.TickFrequency = 10
+        ' Mono anchors TrackBar1 before the PC tab has its size, which puts it past the tab's right
+        ' edge; this puts it back at the right end of lblDir, as TrackBar2 stands in pnlFind.
+        TrackBar1.Left = lblDir.Right - TrackBar1.Width - 4
 
         TrackBar2.Minimum = 40
         TrackBar2.Maximum = Ent_PicPanel2.ClientSize.Width
