@@ -67,27 +67,24 @@ Public Class Ent_ExpTree
     End Sub
 
     Private Function GetFiles(ByVal sPath As String) As String(,)
-        Dim sEntries() As String
-        Dim oInfo As FileSystemInfo
+        Dim oInfos() As FileSystemInfo
 
         Try
-            sEntries = Directory.GetFileSystemEntries(sPath)
-            Array.Sort(sEntries)
-            Dim sFiles(5, sEntries.Length - 1) As String
-            For i As Integer = 0 To sEntries.Length - 1
-                If Directory.Exists(sEntries(i)) Then
-                    oInfo = New DirectoryInfo(sEntries(i))
+            oInfos = New DirectoryInfo(sPath).GetFileSystemInfos()
+            Array.Sort(oInfos, Function(a, b) String.Compare(a.Name, b.Name))
+            Dim sFiles(5, oInfos.Length - 1) As String
+            For i As Integer = 0 To oInfos.Length - 1
+                If TypeOf oInfos(i) Is FileInfo Then
+                    sFiles(1, i) = "1"
+                    sFiles(3, i) = CType(oInfos(i), FileInfo).Length.ToString
+                Else
                     sFiles(1, i) = "0"
                     sFiles(3, i) = "0"
-                Else
-                    oInfo = New FileInfo(sEntries(i))
-                    sFiles(1, i) = "1"
-                    sFiles(3, i) = CType(oInfo, FileInfo).Length.ToString
                 End If
-                sFiles(0, i) = oInfo.Name
-                sFiles(2, i) = oInfo.Extension
-                sFiles(4, i) = oInfo.LastWriteTime.ToString
-                sFiles(5, i) = oInfo.Attributes.ToString
+                sFiles(0, i) = oInfos(i).Name
+                sFiles(2, i) = oInfos(i).Extension
+                sFiles(4, i) = oInfos(i).LastWriteTime.ToString
+                sFiles(5, i) = oInfos(i).Attributes.ToString
             Next
             Return sFiles
         Catch ex As Exception
