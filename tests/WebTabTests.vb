@@ -131,6 +131,8 @@ Public Class WebTabTests
     Public Sub Stop_EndsTheSearchAndANewOneStartsWithEnter()
         pForm.cmbKeyWord.Text = "fish"
         pForm.Button1.PerformClick()
+        ' Stop as a user would: once the search has visibly begun.
+        Assert.True(Pump(Function() ThumbCount(pForm.Ent_PicPanel2) > 0))
         pForm.Button5.PerformClick()
         Assert.True(Pump(Function() pForm.Button1.Enabled))
         Assert.True(ThumbCount(pForm.Ent_PicPanel2) < 45)
