@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Folder tree: a top node for the computer with the drives under it. A folder's subfolders are
 ''' read when it is first expanded, and a double-click on a folder raises ExpTreeDoubleClick.
