@@ -63,9 +63,13 @@ Public Class PcTabTests
     <Fact>
     Public Sub DoubleClickFolder_ShowsThumbnailsOfItsImagesOnly()
         pForm.Ent_PicPanel1.AddItem(New Bitmap(10, 10), "old")
+        ' A file that is no image is reported, and the images after it still load.
+        File.WriteAllText(Path.Combine(psDir, "0bad.png"), "not an image")
+        Dim oSaid = AnswerMessageBox(DialogResult.OK)
         LoadFolder()
         Assert.Equal(psDir & "/", pForm.lblDir.Text)
         Assert.Equal(3, ThumbCount(pForm.Ent_PicPanel1))
+        Assert.NotEqual("", oSaid.Value)
     End Sub
 
     <Fact>

@@ -162,10 +162,11 @@ Public Class WebTabTests
     End Sub
 
     <Fact>
-    Public Sub StoppedStandIn_ShowsNoHitsAndSearchWorksAgain()
+    Public Sub StoppedStandIn_SaysItCannotConnectAndShowsNoHits()
         Open("PROXY=1", "SERVER=127.0.0.1", "PORT=" & SearchStandIn.FreePort())
+        Dim oSaid = AnswerMessageBox(DialogResult.OK)
         Assert.Equal(0, Search("cat"))
-        Assert.Equal("0 件", pForm.lblCnt.Text)
+        Assert.Equal({"サーバへ接続できませんでした", "0 件"}, {oSaid.Value, pForm.lblCnt.Text})
     End Sub
 
 End Class

@@ -97,6 +97,7 @@ Public Class Ent_PicPanel
             ' thin gray frame is drawn on top.
             pPnframeNActPen = New Pen(Me.BackColor, 2.0F)
             grapOb.DrawRectangle(pPnframeNActPen, iXSize + 1, iYSize + 1, iSize - 3, iSize - 3)
+            pPnframeNActPen.Dispose()
             pPnframeNActPen = New Pen(Color.Gray, 0.5F)
             grapOb.DrawRectangle(pPnframeNActPen, iXSize + 1, iYSize + 1, iSize - 3, iSize - 3)
             pPnframeNActPen.Dispose()
@@ -159,7 +160,13 @@ Public Class Ent_PicPanel
 
         Try
             For iCnt = 0 To psFilePath_Bach.Length - 1
-                img = Image.FromFile(psFilePath_Bach(iCnt))
+                ' A file that is not a readable image is reported and skipped; the rest still load.
+                Try
+                    img = Image.FromFile(psFilePath_Bach(iCnt))
+                Catch ex As Exception When Not TypeOf ex Is ThreadAbortException
+                    MsgBox(ex.Message)
+                    Continue For
+                End Try
                 sFN = ""
                 ' Only the part after the last directory separator is stored, so SelectedFielPath
                 ' returns a bare file name, or an empty one when there is no separator.
@@ -230,8 +237,9 @@ Public Class Ent_PicPanel
 
         Try
             ' On the first call the thread is Nothing and the exception is ignored; images already
-            ' added stay in the panel.
+            ' added stay in the panel. The old thread is waited for, as it reads psFilePath_Bach.
             TrdRecv_Bach.Abort()
+            TrdRecv_Bach.Join()
         Catch ex As Exception
 
         End Try
@@ -245,7 +253,7 @@ Public Class Ent_PicPanel
 
         Try
             iCnt2 = 0
-            psFilePath_Bach = Nothing
+            psFilePath_Bach = New String() {}
             For iCnt1 = 0 To sFileName.Length - 1
                 ' Directories are skipped; a path GetAttr cannot read ends the whole call with a
                 ' message and no thread is started.
@@ -375,6 +383,9 @@ Public Class Ent_PicPanel
 
     Private Sub Ent_PicPanel_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
         Try
+            For Each img As Image In parImageLst
+                img.Dispose()
+            Next
             parImageLst.Clear()
         Catch ex As Exception
 

@@ -602,7 +602,11 @@ Partial Public Class Form1
         Try
             client = New System.Net.WebClient
             stream = client.OpenRead(url)
-            image = System.Drawing.Image.FromStream(stream)
+            ' An image keeps reading the stream it was made from, so it gets a copy in memory
+            ' that stays open after the download stream is closed below.
+            Dim oMemStream As New System.IO.MemoryStream
+            stream.CopyTo(oMemStream)
+            image = System.Drawing.Image.FromStream(oMemStream)
         Catch e As System.Exception
         Finally
             '開いているストリームを閉じる
@@ -690,8 +694,8 @@ Partial Public Class Form1
 
     Function InputNumCheck(ByVal sCheck As String) As Boolean
 
-        ' This returns True only for a positive whole number without ".", "+", "," or "\". "12"
-        ' gives True, while "1.5", "+3", "0" and "-5" give False.
+        ' This returns True only for a positive whole number within Integer range without ".", "+",
+        ' "," or "\". "12" gives True, while "1.5", "+3", "0", "-5" and "9e9" give False.
         InputNumCheck = False
 
         If Not IsNumeric(sCheck) Then
@@ -702,7 +706,7 @@ Partial Public Class Form1
         ElseIf sCheck.IndexOf("+") > -1 Then
         ElseIf sCheck.IndexOf(",") > -1 Then
         ElseIf sCheck.IndexOf("\") > -1 Then
-        ElseIf CLng(sCheck) <= 0 Then
+        ElseIf CLng(sCheck) <= 0 OrElse CLng(sCheck) > Integer.MaxValue Then
         Else
             Return True
         End If

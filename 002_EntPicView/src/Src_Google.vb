@@ -173,7 +173,7 @@ Public Class Src_Google
                         bNetOn = True
                     End If
                 Next
-                ' ReadPage returns "" on failure, which also clears pbNext and ends the loop.
+                ' A page without a next link clears pbNext, which ends the loop.
                 If sHtml.IndexOf("img src=/intl/ja/nav_next.gif") = -1 Then
                     pbNext = False
                 Else
@@ -214,7 +214,7 @@ Public Class Src_Google
     End Function
 
     ''' <summary>
-    ''' Returns "" on any failure except a thread abort; errors are not reported.
+    ''' Returns "" when no response came; a failed request throws to GetImages, which reports it.
     ''' </summary>
     Private Function ReadPage(ByVal sUrl As String) As String
         Dim sHtml As String
@@ -235,7 +235,7 @@ Public Class Src_Google
 
             If Me.pbProxy Then
                 sProcyUrl = "http://" & psPxServer & ":" & psPxPort
-                ' A malformed server or port makes New Uri throw, and the page comes back as "".
+                ' A malformed server or port makes New Uri throw, which GetImages reports.
                 newUri = New Uri(sProcyUrl)
                 wpObj.Address = newUri
             End If
@@ -261,6 +261,7 @@ Public Class Src_Google
         Catch ex As Threading.ThreadAbortException
             Throw
         Catch ex As Exception
+            Throw
         Finally
             If readResStream IsNot Nothing Then
                 readResStream.Close()
