@@ -78,10 +78,8 @@ Public Class Src_Google
         Dim iPageImgCnt, iCnt As Integer
         Dim i As Integer
         Dim sUrl As String
-        Dim sPage As String = ""
         Dim sImgUrl As String
         Dim sTmpStr() As String
-        Dim sTmp As String
         Dim sTmpx() As String
         Dim bNetOn As Boolean = False
 
@@ -161,10 +159,7 @@ Public Class Src_Google
                         ' Substring(4) drops "src=".
                         sImgUrl = "http://www.google.co.jp" & sTmpStr(i + 1).Substring(4)
                         sTmpx = sTmpStr(i).Split("&"c)
-                        ' This skips the first 20 characters (PageSize) of a token that starts
-                        ' with the 13-character "href=/imgres?". Changing PageSize also moves this
-                        ' offset.
-                        Dim sLargeURL As String = sTmpx(0).Substring(PageSize)
+                        Dim sLargeURL As String = sTmpx(0).Substring("href=/imgres?imgurl=".Length)
                         ' A second field shorter than "imgrefurl=" makes Substring throw, which is
                         ' caught below and shown as a connection error.
                         Dim sPageURL As String = sTmpx(1).Substring("imgrefurl=".Length)
@@ -221,12 +216,11 @@ Public Class Src_Google
         Dim wr As HttpWebRequest = Nothing
         Dim res As HttpWebResponse = Nothing
 
-        Dim pxObj As New WebProxy
         Dim newUri As Uri
 
         Dim wpObj As New WebProxy
 
-        Dim sProcyUrl As String
+        Dim sProxyUrl As String
 
         sHtml = ""
         Dim gResStream As Stream = Nothing
@@ -234,9 +228,9 @@ Public Class Src_Google
         Try
 
             If Me.pbProxy Then
-                sProcyUrl = "http://" & psPxServer & ":" & psPxPort
+                sProxyUrl = "http://" & psPxServer & ":" & psPxPort
                 ' A malformed server or port makes New Uri throw, which GetImages reports.
-                newUri = New Uri(sProcyUrl)
+                newUri = New Uri(sProxyUrl)
                 wpObj.Address = newUri
             End If
 
@@ -249,19 +243,14 @@ Public Class Src_Google
 
             res = DirectCast(wr.GetResponse(), HttpWebResponse)
             If wr.HaveResponse Then
-                Dim objResp As System.Net.HttpWebResponse = CType(wr.GetResponse(), System.Net.HttpWebResponse)
-                gResStream = objResp.GetResponseStream()
-                readResStream = New StreamReader(gResStream, Me.pUTF8Enc)
+                gResStream = res.GetResponseStream()
+                readResStream = New StreamReader(gResStream, pUTF8Enc)
                 sHtml = readResStream.ReadToEnd()
             Else
                 sHtml = ""
             End If
 
 
-        Catch ex As Threading.ThreadAbortException
-            Throw
-        Catch ex As Exception
-            Throw
         Finally
             If readResStream IsNot Nothing Then
                 readResStream.Close()
