@@ -34,7 +34,7 @@ Module Module1
 
         Dim bTreeFlg As Boolean
         Dim iTreeWidth As Integer
-        Dim iTimeOut As String
+        Dim iTimeOut As Integer
 
 
     End Structure

@@ -9,7 +9,7 @@ Public Class frmProk
         chkProxy.Checked = gstOptionInf.bProxyFlg
         txtServer.Text = gstOptionInf.sIp
         txtPort.Text = gstOptionInf.sPort
-        numTimeOut.Value = Math.Max(numTimeOut.Minimum, Math.Min(numTimeOut.Maximum, CInt(gstOptionInf.iTimeOut)))
+        numTimeOut.Value = Math.Max(numTimeOut.Minimum, Math.Min(numTimeOut.Maximum, gstOptionInf.iTimeOut))
         chkTree.Checked = gstOptionInf.bTreeFlg
     End Sub
 
