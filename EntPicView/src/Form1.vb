@@ -42,7 +42,7 @@ Partial Public Class Form1
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'オプション
         gsAppPath = Application.StartupPath
-        gsINIFilePath = gsAppPath & "\set.ini"
+        gsINIFilePath = gsAppPath & "\" & INI_FILE
 
         Dim data As String
 
@@ -52,7 +52,7 @@ Partial Public Class Form1
             ' then applies the default.
             data = clComm.GetIniData("SYSTEM", "MODE")
 
-            If data = "NON" Then
+            If data = DEF_KEY_DATA Then
                 gstOptionInf.iDspKensu = 5
             Else
                 If Not IsNumeric(data) Then
@@ -87,7 +87,7 @@ Partial Public Class Form1
         Try
             data = clComm.GetIniData("SYSTEM", "SERVER")
 
-            If data = "NON" Then
+            If data = DEF_KEY_DATA Then
                 gstOptionInf.sIp = ""
             Else
                 gstOptionInf.sIp = data
@@ -100,7 +100,7 @@ Partial Public Class Form1
             data = clComm.GetIniData("SYSTEM", "PORT")
 
             ' Only 1 to 9999 is kept, still as text; anything else leaves the port empty.
-            If data = "NON" Then
+            If data = DEF_KEY_DATA Then
                 gstOptionInf.sPort = ""
             ElseIf Not IsNumeric(data) Then
                 gstOptionInf.sPort = ""
@@ -119,7 +119,7 @@ Partial Public Class Form1
             data = clComm.GetIniData("SYSTEM", "TREEWD")
 
             ' The width must be above 0 and below the form width at load, otherwise 152 is used.
-            If data = "NON" Then
+            If data = DEF_KEY_DATA Then
                 gstOptionInf.iTreeWidth = 152
             ElseIf Not IsNumeric(data) Then
                 gstOptionInf.iTreeWidth = 152
@@ -141,7 +141,7 @@ Partial Public Class Form1
 
             ' Unlike the other keys, out-of-range timeouts are clamped: 0 or less gives 0 and over
             ' 999 gives 999. Only "NON" or text that is not a number gives 60.
-            If data = "NON" Then
+            If data = DEF_KEY_DATA Then
                 gstOptionInf.iTimeOut = 60
             ElseIf Not IsNumeric(data) Then
                 gstOptionInf.iTimeOut = 60
@@ -161,7 +161,7 @@ Partial Public Class Form1
 
             ' "NON" or "1" turns the flag on, and any other value turns it off. This flag decides
             ' whether the tree width is written back on close.
-            If data = "NON" Then
+            If data = DEF_KEY_DATA Then
                 gstOptionInf.bTreeFlg = True
             ElseIf data = "1" Then
                 gstOptionInf.bTreeFlg = True
@@ -211,7 +211,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim iTmp As Integer = 0
 
         Dim blFlg As Boolean = False
 
@@ -312,7 +311,7 @@ Partial Public Class Form1
 
         Else
             If MsgBox("読込みを中止しますか" _
-                     , MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, "Life シリーズ ") = MsgBoxResult.Yes Then
+                     , MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, gCon_MsgTitle) = MsgBoxResult.Yes Then
                 Try
                     TrdRead.Abort()
                 Catch ex As Exception
@@ -368,14 +367,14 @@ Partial Public Class Form1
 
 
             If giLoadFlg <> 0 Then
-                MsgBox("ファイルを読込み中です", MsgBoxStyle.Exclamation, "Life シリーズ ")
+                MsgBox("ファイルを読込み中です", MsgBoxStyle.Exclamation, gCon_MsgTitle)
                 Exit Sub
             End If
 
             ' A changed folder structure never loads images; it only offers a reload.
             If pblExistFlg = False Then
                 If MsgBox("ﾃﾞｨﾚｸﾄﾘ構成が変更されています。" + vbCrLf + "ﾘﾛｰﾄﾞしますか" _
-                    , MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Life シリーズ ") = MsgBoxResult.Yes Then
+                    , MsgBoxStyle.Question Or MsgBoxStyle.YesNo, gCon_MsgTitle) = MsgBoxResult.Yes Then
                     Call initExec()
                 End If
                 Exit Sub
@@ -404,7 +403,7 @@ Partial Public Class Form1
         Catch ex As Exception
             ' This clears the flag if setup fails, so the tree is not left locked out.
             giLoadFlg = 0
-            MsgBox(ex.Message, MsgBoxStyle.Critical, "Life シリーズ ")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, gCon_MsgTitle)
             Exit Sub
         End Try
 
@@ -438,15 +437,11 @@ Partial Public Class Form1
 #End Region
     Private Sub ThrReadFile()
         Dim i As Integer
-        Dim pblmg As System.Drawing.Image = Nothing
-        Dim piLenGet As Integer = 0
         Dim psGetFileFullPath() As String = Nothing
-        Dim psFileWk As String = Nothing
 
         Try
             'リスト追加用デリゲート
             Dim Add_Image_Bach As New AddImage_BachDelegate(AddressOf AddPictImage_Bach)
-            Dim AddPictImageForTempDelegate As New AddImageForTempDelegate(AddressOf Me.AddPictImageForTemp)
 
             '画像一件分の値を取得
             'ヒット件数分ループ
@@ -487,9 +482,8 @@ Partial Public Class Form1
 
         Catch ex As System.Threading.ThreadAbortException
         Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Critical, "Life シリーズ ")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, gCon_MsgTitle)
         Finally
-            pblmg = Nothing
             ' This runs after normal completion, an error, or an Abort from the stop menu or form
             ' close. It is what lets the menus and the tree take a new folder again.
             giLoadFlg = 0
@@ -500,7 +494,6 @@ Partial Public Class Form1
 
     Private Sub Ent_PicPanel1_MouseDown1(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Ent_PicPanel1.MouseDown
         Dim psWork As String = ""
-        Dim psFileExec As String = Application.StartupPath & "\Ent_ChldView.exe"
         Dim psFilePath As String = ""
 
         Try
@@ -529,7 +522,7 @@ Partial Public Class Form1
             End If
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message, "Life シリーズ ")
+            MessageBox.Show(ex.Message, gCon_MsgTitle)
         End Try
     End Sub
 
@@ -730,13 +723,13 @@ Partial Public Class Form1
             'ページ入力チェック
             If chkPage.Checked = True Then
                 If txtPage.Text.Trim = "" Then
-                    MessageBox.Show("ページ指定の入力が不正です", "Life シリーズ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show("ページ指定の入力が不正です", gCon_MsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     txtPage.Focus()
                     Exit Sub
                 End If
                 '入力チェック
                 If Not InputNumCheck(txtPage.Text.Trim) Then
-                    MessageBox.Show("ページ指定の入力が不正です", "Life シリーズ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show("ページ指定の入力が不正です", gCon_MsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     txtPage.Focus()
                     Exit Sub
                 End If
@@ -964,7 +957,7 @@ Partial Public Class Form1
                 End If
             End If
         Catch ex As Exception
-            MessageBox.Show(ex.Message, "Life シリーズ ")
+            MessageBox.Show(ex.Message, gCon_MsgTitle)
         End Try
     End Sub
 

@@ -19,7 +19,7 @@ Public Class frmProk
         'ポート入力チェック
         If txtPort.Text.Trim <> "" Then
             If Not Integer.TryParse(txtPort.Text.Trim, iPort) OrElse iPort < 1 OrElse iPort > 9999 Then
-                MessageBox.Show("ポートの入力が不正です", "Life シリーズ ", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("ポートの入力が不正です", gCon_MsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 txtPort.Focus()
                 Exit Sub
             End If
