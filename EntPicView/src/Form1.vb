@@ -920,8 +920,8 @@ Partial Public Class Form1
             Next
             Me.Invoke(dlgExecStatus, New Object() {0})
             Me.Invoke(New DspCountDelegate(AddressOf DspCount), New Object() {iCnt})
-            Me.Invoke(New DspPageDelegate(AddressOf DspPage), New Object() {pclSrc_Google.MaxPage})
-            Me.Invoke(New BackBtnEnabledDelegate(AddressOf BackBtnEnabled), New Object() {pclSrc_Google.MaxPage > 1})
+            Me.Invoke(New DspPageDelegate(AddressOf DspPage), New Object() {pclSrc_Google.CurrentPage})
+            Me.Invoke(New BackBtnEnabledDelegate(AddressOf BackBtnEnabled), New Object() {pclSrc_Google.CurrentPage > 1})
             Me.Invoke(New NextBtnEnabledDelegate(AddressOf NextBtnEnabled), New Object() {pclSrc_Google.NextData})
         Catch ex As System.Threading.ThreadAbortException
         Catch ex As Exception

@@ -18,7 +18,7 @@ Public Class Src_Google
     Private Shared pUTF8Enc As Encoding = Encoding.GetEncoding("UTF-8")
     Private pUrl As String = "http://images.google.co.jp/images?hl=ja&lr="
     Private pUrlPage As String = "&start="
-    Protected piMaxPage As Integer
+    Protected piCurrentPage As Integer
     '次が存在するかどうか
     Protected pbNext As Boolean
     Protected pbProxy As Boolean = False
@@ -39,7 +39,7 @@ Public Class Src_Google
     End Sub
     Public Sub Reset()
         pbNext = True
-        piMaxPage = 1
+        piCurrentPage = 1
         clImageBox.ReSet()
         piStart = 0
     End Sub
@@ -50,7 +50,7 @@ Public Class Src_Google
 
         If pbNext Then
             '次がある場合ページ数を１追加
-            piMaxPage += 1
+            piCurrentPage += 1
         End If
         Return pbNext
     End Function
@@ -60,9 +60,9 @@ Public Class Src_Google
     ''' </summary>
     Private Function MoveRev() As Boolean
         Dim bRet As Boolean = False
-        If piMaxPage > 1 Then
+        If piCurrentPage > 1 Then
             bRet = True
-            piMaxPage -= 1
+            piCurrentPage -= 1
         Else
             bRet = False
         End If
@@ -71,7 +71,7 @@ Public Class Src_Google
     ''' <summary>
     ''' iMode 0 is the first page, 1 the next, 2 the previous and 3 the page in
     ''' gstOptionInf.iSiteiPage. If the next or previous page is not available, the previous results
-    ''' are returned unchanged. MaxPage becomes 0 when nothing is found or a request fails.
+    ''' are returned unchanged. CurrentPage becomes 0 when nothing is found or a request fails.
     ''' </summary>
     Public Function GetImages(ByVal query As String, ByVal iMode As Integer) As ImageBox
         Dim sHtml As String
@@ -88,7 +88,7 @@ Public Class Src_Google
             piStart = 0
             Select Case iMode
                 Case 0
-                    piMaxPage = 1
+                    piCurrentPage = 1
                 Case 1
                     If MoveNext() = False Then
                         Return clImageBox
@@ -98,14 +98,14 @@ Public Class Src_Google
                         Return clImageBox
                     End If
                 Case 3
-                    piMaxPage = gstOptionInf.iSiteiPage
+                    piCurrentPage = gstOptionInf.iSiteiPage
             End Select
             ' Pages are 1-based. For example, page 3 gives (3 - 1) * (20 * 10) = 400.
-            piStart = ((piMaxPage - 1) * (PageSize * piReadImgMode))
+            piStart = ((piCurrentPage - 1) * (PageSize * piReadImgMode))
             clImageBox.ReSet()
 
             For iCnt = 1 To piReadImgMode
-                ' An empty query sends no request, so bNetOn stays False and MaxPage becomes 0.
+                ' An empty query sends no request, so bNetOn stays False and CurrentPage becomes 0.
                 If query = "" Then
                     Exit For
                 End If
@@ -195,12 +195,12 @@ Public Class Src_Google
             Next
 
             If bNetOn = False Then
-                piMaxPage = 0
+                piCurrentPage = 0
             End If
         Catch ex As System.Threading.ThreadAbortException
-            piMaxPage = 0
+            piCurrentPage = 0
         Catch ex As Exception
-            piMaxPage = 0
+            piCurrentPage = 0
             MessageBox.Show("サーバへ接続できませんでした", gCon_MsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             GC.Collect()
@@ -270,7 +270,7 @@ Public Class Src_Google
         Return sHtml
     End Function
     ''' <summary>
-    ''' A value below 1 sends no request, so MaxPage becomes 0.
+    ''' A value below 1 sends no request, so CurrentPage becomes 0.
     ''' </summary>
     Public Property ReadImgCntMode() As Integer
         Get
@@ -311,9 +311,9 @@ Public Class Src_Google
     ''' <summary>
     ''' Current 1-based page, or 0 after a failure or an empty result.
     ''' </summary>
-    Public ReadOnly Property MaxPage() As Integer
+    Public ReadOnly Property CurrentPage() As Integer
         Get
-            Return Me.piMaxPage
+            Return Me.piCurrentPage
         End Get
     End Property
 
