@@ -143,6 +143,31 @@ Public Class WebTabTests
     End Sub
 
     <Fact>
+    Public Sub Stop_WhileThePageIsRequested_ShowsNoErrorAndEnablesSearch()
+        ' A server that takes the request and never answers keeps the worker in GetResponse.
+        Dim oListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, SearchStandIn.FreePort())
+        oListener.Start()
+        Open("PROXY=1", "SERVER=127.0.0.1", "PORT=" & CType(oListener.LocalEndpoint, Net.IPEndPoint).Port)
+        Dim oAccept = oListener.AcceptTcpClientAsync()
+        pForm.cmbKeyWord.Text = "cat"
+        pForm.Button1.PerformClick()
+        Assert.True(Pump(Function() oAccept.IsCompleted))
+        ' An error box is answered, so that the test fails on it rather than waits; once this
+        ' form has closed, the handler answers no other test's box.
+        Dim bBox As Boolean = False
+        OnNextDialog(Function(f) pForm.Visible AndAlso f.GetType().Name = "MessageBoxForm",
+                     Sub(m)
+                         bBox = True
+                         m.DialogResult = DialogResult.OK
+                     End Sub)
+        pForm.Button5.PerformClick()
+        Assert.True(Pump(Function() pForm.Button1.Enabled))
+        Assert.False(bBox)
+        Assert.Equal("", pForm.lblCnt.Text)
+        oListener.Stop()
+    End Sub
+
+    <Fact>
     Public Sub WebThumbnail_ClickShowsItsUrlAndDoubleClickOpensIt()
         Search("cat_icon")
         Assert.Equal("http://127.0.0.1:" & pStandIn.Port & "/img/0/cat_icon.png", FirstUrl())

@@ -209,7 +209,8 @@ Public Class Src_Google
     End Function
 
     ''' <summary>
-    ''' Returns "" when no response came; a failed request throws to GetImages, which reports it.
+    ''' Returns "" when no response came; a failed request throws to GetImages, which reports it,
+    ''' and an aborted one ends the search as an abort.
     ''' </summary>
     Private Function ReadPage(ByVal sUrl As String) As String
         Dim sHtml As String
@@ -251,6 +252,10 @@ Public Class Src_Google
             End If
 
 
+        Catch ex As WebException When TypeOf ex.InnerException Is ThreadAbortException
+            ' Mono hands on an abort that comes during the request as a WebException; abort
+            ' again so that the search ends as a stopped one does.
+            Thread.CurrentThread.Abort()
         Finally
             If readResStream IsNot Nothing Then
                 readResStream.Close()
