@@ -164,6 +164,11 @@ Public Class WebTabTests
         Assert.True(Pump(Function() pForm.Button1.Enabled))
         Assert.False(bBox)
         Assert.Equal("", pForm.lblCnt.Text)
+        ' The stopped request gives up its connection, which the next search would wait for.
+        Dim oStream = oAccept.Result.GetStream()
+        oStream.ReadTimeout = 5000
+        Do
+        Loop While oStream.Read(New Byte(1023) {}, 0, 1024) > 0
         oListener.Stop()
     End Sub
 

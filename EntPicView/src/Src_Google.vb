@@ -253,8 +253,10 @@ Public Class Src_Google
 
 
         Catch ex As WebException When TypeOf ex.InnerException Is ThreadAbortException
-            ' Mono hands on an abort that comes during the request as a WebException; abort
-            ' again so that the search ends as a stopped one does.
+            ' Mono hands on an abort that comes during the request as a WebException. The request
+            ' is abandoned so that it frees its connection for the next search, and the abort is
+            ' raised again so that the search ends as a stopped one does.
+            wr.Abort()
             Thread.CurrentThread.Abort()
         Finally
             If readResStream IsNot Nothing Then
